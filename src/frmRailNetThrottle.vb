@@ -642,17 +642,17 @@ Partial Public Class frmRailNetThrottle
         ' if Value is set outside Minimum to Maximum.
         trkBarSpeed.Maximum = arLocomotiveData(15, intActiveLocomotive)
         If arLocomotiveData(15, intActiveLocomotive) = 14 Then
-            rad14.Select()
+            rad14.Checked = True
         ElseIf arLocomotiveData(15, intActiveLocomotive) = 128 Then
-            rad128.Select()
+            rad128.Checked = True
         Else
-            rad28.Select()
+            rad28.Checked = True
         End If
         ' 0 is forward. AdjustThrottle stores -1 for reverse.
         If arLocomotiveData(16, intActiveLocomotive) = 0 Then
-            radForward.Select()
+            radForward.Checked = True
         Else
-            radReverse.Select()
+            radReverse.Checked = True
         End If
         trkBarSpeed.Value = arLocomotiveData(14, intActiveLocomotive)
         txtbxSpeed.Text = CStr(trkBarSpeed.Value)
