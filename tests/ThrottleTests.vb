@@ -67,21 +67,25 @@ Public Class ThrottleTests
     Private frm As frmRailNetThrottle
 
     ' Starts the form as the program does, then points it at the listener.
-    Private Function Open() As frmRailNetThrottle
+    Private Sub Open()
         frm = New frmRailNetThrottle
         frm.Show()
         frm.txtbxServerIP.Text = "127.0.0.1"
         frm.txtbxServerPort.Text = CStr(server.Port)
-        Return frm
-    End Function
+    End Sub
 
     Private Sub SelectLoco(ByVal address As String)
         frm.txtbxLocomotiveNumber.Text = address
         frm.btnSelectLoco.PerformClick()
     End Sub
 
+    ' Raises a control's event through its protected On method, as the control itself does.
+    Private Shared Sub Raise(ByVal ctl As Control, ByVal method As String, ByVal e As EventArgs)
+        ctl.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctl, {e})
+    End Sub
+
     Private Shared Sub MouseUp(ByVal ctl As Control)
-        ctl.GetType().GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctl, {New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)})
+        Raise(ctl, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -239,7 +243,7 @@ Public Class ThrottleTests
         Open()
         SelectLoco("3")
         frm.trkBarSpeed.Value = 10
-        frm.trkBarSpeed.GetType().GetMethod("OnScroll", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm.trkBarSpeed, {EventArgs.Empty})
+        Raise(frm.trkBarSpeed, "OnScroll", EventArgs.Empty)
         Assert.Equal("10", frm.txtbxSpeed.Text)
         Assert.Single(server.Commands)
         MouseUp(frm.trkBarSpeed)
