@@ -42,8 +42,8 @@ Partial Public Class frmRailNetThrottle
         Dim registKey As Microsoft.Win32.RegistryKey
 
         ' IsNumeric also accepts text such as 3.5, which CType then rounds to an Integer. Values
-        ' outside the Integer range pass here, but CType throws an OverflowException.
-        If IsNumeric(txtbxLocomotiveNumber.Text) = False Then
+        ' outside the Integer range are cleared like text that is not numeric.
+        If IsNumeric(txtbxLocomotiveNumber.Text) = False OrElse Math.Abs(CDbl(txtbxLocomotiveNumber.Text)) > Integer.MaxValue Then
             txtbxLocomotiveNumber.Text = ""
             Return
         End If
@@ -155,11 +155,15 @@ Partial Public Class frmRailNetThrottle
         txtbxLocomotiveNumber.Text = ""
 
         ' Set the registry value so that it automatically fills the server
-        ' address and port
-        registKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\LanraVex\RailNetThrottle", True)
-        registKey.SetValue("ServerAddress", CObj(txtbxServerIP.Text))
-        registKey.SetValue("PortAddress", CObj(txtbxServerPort.Text))
-        registKey.Close()
+        ' address and port. A user who may not write the machine-wide key keeps the
+        ' values in the form only.
+        Try
+            registKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\LanraVex\RailNetThrottle", True)
+            registKey.SetValue("ServerAddress", CObj(txtbxServerIP.Text))
+            registKey.SetValue("PortAddress", CObj(txtbxServerPort.Text))
+            registKey.Close()
+        Catch
+        End Try
     End Sub
 
     ''' <summary>
@@ -186,6 +190,7 @@ Partial Public Class frmRailNetThrottle
             ' a refused connection.
             tcpClient.Connect(txtbxServerIP.Text, CType(txtbxServerPort.Text, Integer))
         Catch e As Exception
+            tcpClient.Close()
             MsgBox("Connection to Server failed with return code: " & e.Message)
             Return
         End Try
@@ -211,10 +216,9 @@ Partial Public Class frmRailNetThrottle
             End If
         Loop
         If tcpClient.GetStream.DataAvailable = True Then
-            ' One read only. Bytes the reply does not fill stay zero and are decoded as NUL
-            ' characters in the text shown.
-            tcpClient.GetStream.Read(strReceived, 0, strReceived.Length)
-            strReturnData = System.Text.Encoding.Default.GetString(strReceived)
+            ' One read only, and only the bytes it read are shown.
+            Dim intBytesRead As Integer = tcpClient.GetStream.Read(strReceived, 0, strReceived.Length)
+            strReturnData = System.Text.Encoding.Default.GetString(strReceived, 0, intBytesRead)
             strSplitData = strReturnData.Split(":"c)
             txtbxCommunications.Text = strReturnData & vbCrLf & strReturnCommand
         End If
@@ -260,12 +264,17 @@ Partial Public Class frmRailNetThrottle
                 ' if no key, create key with default value
                 If TypeOf eX Is NullReferenceException Then
                     ' Create the key with defaults, then loop back and read it again. Any other
-                    ' exception leaves the loop and keeps the values already in the text boxes.
-                    registKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\LanraVex\RailNetThrottle")
-                    registKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\LanraVex\RailNetThrottle", True)
-                    registKey.SetValue("ServerAddress", CObj("127.0.0.1"))
-                    registKey.SetValue("PortAddress", CObj("8000"))
-                    registKey.Close()
+                    ' exception, or a user who may not create the machine-wide key, leaves the
+                    ' loop and keeps the values already in the text boxes.
+                    Try
+                        registKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\LanraVex\RailNetThrottle")
+                        registKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\LanraVex\RailNetThrottle", True)
+                        registKey.SetValue("ServerAddress", CObj("127.0.0.1"))
+                        registKey.SetValue("PortAddress", CObj("8000"))
+                        registKey.Close()
+                    Catch
+                        Exit Do
+                    End Try
                 Else
                     Exit Do
                 End If
@@ -276,9 +285,11 @@ Partial Public Class frmRailNetThrottle
 
     Private Sub trkBarSpeed_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles trkBarSpeed.Scroll
 
-        ' Only updates the display while dragging. The command is sent once, on mouse release, by
-        ' trkBarSpeed_MouseUp.
+        ' Only updates the display while dragging, when the trackbar holds the mouse. The command
+        ' is then sent once, on mouse release, by trkBarSpeed_MouseUp. A scroll by keyboard or
+        ' mouse wheel sends at once.
         txtbxSpeed.Text = CStr(trkBarSpeed.Value)
+        If Not trkBarSpeed.Capture Then AdjustThrottle()
 
     End Sub
     ''' <summary>
@@ -534,8 +545,8 @@ Partial Public Class frmRailNetThrottle
 
     ''' <summary>
     ''' By mouse-up the click has already changed the radio buttons, so radReverse.Checked shows the
-    ''' new direction. Speed comes from the displayed text, and row 16 is not written here. It is
-    ''' stored only by AdjustThrottle.
+    ''' new direction. Speed comes from the displayed text. The direction is stored in row 16 (-1
+    ''' reverse, 0 forward), as AdjustThrottle stores it.
     ''' </summary>
     Private Sub radForward_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles radForward.MouseUp
 
@@ -543,6 +554,7 @@ Partial Public Class frmRailNetThrottle
 
         strDirection = ""
         If radReverse.Checked Then strDirection = "-"
+        arLocomotiveData(16, intActiveLocomotive) = If(radReverse.Checked, -1, 0)
         ' Command shape: ip:number:TH:address:[-]speed:steps, for example ip:7:TH:3:-10:28 for
         ' address 3, reverse, speed 10 of 28.
         Call SendDCCServer(strIPAddress & ":" & lngCommandNumber & ":TH:" & arLocomotiveData(0, intActiveLocomotive) & ":" & strDirection & Trim(txtbxSpeed.Text) & ":" & trkBarSpeed.Maximum, lngCommandNumber)
@@ -556,6 +568,7 @@ Partial Public Class frmRailNetThrottle
 
         strDirection = ""
         If radReverse.Checked Then strDirection = "-"
+        arLocomotiveData(16, intActiveLocomotive) = If(radReverse.Checked, -1, 0)
         Call SendDCCServer(strIPAddress & ":" & lngCommandNumber & ":TH:" & arLocomotiveData(0, intActiveLocomotive) & ":" & strDirection & Trim(txtbxSpeed.Text) & ":" & trkBarSpeed.Maximum, lngCommandNumber)
         lngCommandNumber += 1
 
@@ -901,7 +914,8 @@ Partial Public Class frmRailNetThrottle
     End Sub
 
     ''' <summary>
-    ''' The one point where dragging the trackbar sends a command. Scroll only updates the display.
+    ''' The one point where dragging the trackbar sends a command. Scroll only updates the display
+    ''' while the trackbar holds the mouse.
     ''' </summary>
     Private Sub trkBarSpeed_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles trkBarSpeed.MouseUp
         AdjustThrottle()

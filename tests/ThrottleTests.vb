@@ -243,15 +243,23 @@ Public Class ThrottleTests
         Open()
         SelectLoco("3")
         frm.trkBarSpeed.Value = 10
+        ' While it is dragged, the trackbar holds the mouse.
+        frm.trkBarSpeed.Capture = True
         Raise(frm.trkBarSpeed, "OnScroll", EventArgs.Empty)
         Assert.Equal("10", frm.txtbxSpeed.Text)
         Assert.Single(server.Commands)
+        frm.trkBarSpeed.Capture = False
         MouseUp(frm.trkBarSpeed)
         Assert.Equal("2:TH:3:10:28", server.Last())
 
+        ' A key on the focused trackbar moves it and sends at once.
+        Raise(frm.trkBarSpeed, "OnKeyDown", New KeyEventArgs(Keys.Up))
+        Assert.Equal("11", frm.txtbxSpeed.Text)
+        Assert.Equal("3:TH:3:11:28", server.Last())
+
         frm.radReverse.Checked = True
         frm.btnSlowIncrease.PerformClick()
-        Assert.Equal("3:TH:3:-11:28", server.Last())
+        Assert.Equal("4:TH:3:-12:28", server.Last())
     End Sub
 
     <Fact>
@@ -276,9 +284,13 @@ Public Class ThrottleTests
         frm.radReverse.Checked = True
         MouseUp(frm.radReverse)
         Assert.Equal("3:TH:3:-4:28", server.Last())
+        ' The new direction is kept for the locomotive and shown again when it is recalled.
+        SelectLoco("5")
+        frm.btnRecall1.PerformClick()
+        Assert.True(frm.radReverse.Checked)
         frm.radForward.Checked = True
         MouseUp(frm.radForward)
-        Assert.Equal("4:TH:3:4:28", server.Last())
+        Assert.Equal("5:TH:3:4:28", server.Last())
     End Sub
 
     <Fact>
