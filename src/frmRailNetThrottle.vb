@@ -184,7 +184,6 @@ Partial Public Class frmRailNetThrottle
         'Send string command to server.
         'Create a client to send the command.
         Dim tcpClient As New System.Net.Sockets.TcpClient
-        Dim strSend As String
         Try
             ' A non-numeric port makes CType throw here as well, so it is reported the same way as
             ' a refused connection.
@@ -194,12 +193,10 @@ Partial Public Class frmRailNetThrottle
             MsgBox("Connection to Server failed with return code: " & e.Message)
             Return
         End Try
-        strSend = strCommand
         'Convert from string to byte array.
-        Dim CharArray As Char() = strSend.ToCharArray()
         ' Encoding.Default is the system ANSI code page. The reply is decoded with the same
         ' encoding.
-        Dim sendBytes As [Byte]() = System.Text.Encoding.Default.GetBytes(CharArray)
+        Dim sendBytes As [Byte]() = System.Text.Encoding.Default.GetBytes(strCommand)
         tcpClient.GetStream.Write(sendBytes, 0, sendBytes.Length)
 
         'Read the reply in from the DCCServer.
