@@ -177,7 +177,7 @@ Partial Public Class frmRailNetThrottle
         Dim strSplitData() As String
         Dim strReturnCommand As String
         ' 101 bytes (indices 0 to 100). One read takes at most this much of the reply.
-        Dim strReceived(100) As Byte
+        Dim bytReceived(100) As Byte
 
         txtbxCommunications.BackColor = Color.FromArgb(255, 0, 0)
 
@@ -214,8 +214,8 @@ Partial Public Class frmRailNetThrottle
         Loop
         If tcpClient.GetStream.DataAvailable = True Then
             ' One read only, and only the bytes it read are shown.
-            Dim intBytesRead As Integer = tcpClient.GetStream.Read(strReceived, 0, strReceived.Length)
-            strReturnData = System.Text.Encoding.Default.GetString(strReceived, 0, intBytesRead)
+            Dim intBytesRead As Integer = tcpClient.GetStream.Read(bytReceived, 0, bytReceived.Length)
+            strReturnData = System.Text.Encoding.Default.GetString(bytReceived, 0, intBytesRead)
             strSplitData = strReturnData.Split(":"c)
             txtbxCommunications.Text = strReturnData & vbCrLf & strReturnCommand
         End If
