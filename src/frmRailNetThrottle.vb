@@ -159,8 +159,8 @@ Partial Public Class frmRailNetThrottle
         ' values in the form only.
         Try
             registKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\LanraVex\RailNetThrottle", True)
-            registKey.SetValue("ServerAddress", CObj(txtbxServerIP.Text))
-            registKey.SetValue("PortAddress", CObj(txtbxServerPort.Text))
+            registKey.SetValue("ServerAddress", txtbxServerIP.Text)
+            registKey.SetValue("PortAddress", txtbxServerPort.Text)
             registKey.Close()
         Catch
         End Try
@@ -266,8 +266,8 @@ Partial Public Class frmRailNetThrottle
                     Try
                         registKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\LanraVex\RailNetThrottle")
                         registKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\LanraVex\RailNetThrottle", True)
-                        registKey.SetValue("ServerAddress", CObj("127.0.0.1"))
-                        registKey.SetValue("PortAddress", CObj("8000"))
+                        registKey.SetValue("ServerAddress", "127.0.0.1")
+                        registKey.SetValue("PortAddress", "8000")
                         registKey.Close()
                     Catch
                         Exit Do
